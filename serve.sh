@@ -4,7 +4,7 @@
 # Given a command, it runs that command once the page answers, then stops the site.
 set -e
 cd "$(dirname "$0")"
-export PORT=${PORT:-8080} FASTCGI_PORT=${FASTCGI_PORT:-9080} MONO_IOMAP=all
+export PORT=${PORT:-8080} FASTCGI_PORT=${FASTCGI_PORT:-9080}
 dotnet build src/WebApplication1.vbproj
 run=$(mktemp -d)
 cat > "$run/nginx.conf" <<CONF
