@@ -30,7 +30,7 @@ Public Partial Class WebForm1
 
             ' Type.GetType returns Nothing for a name it cannot resolve, and CreateInstance
             ' then throws.
-            Dim subReportType1 As Type = Type.[GetType](subReportSource1.TypeName)
+            Dim subReportType1 As Type = Type.GetType(subReportSource1.TypeName)
             Dim childReport1 As Report = CType(Activator.CreateInstance(subReportType1), Report)
             ' The child report's DataSource must be a SqlDataSource. Any other type makes this
             ' cast throw.
@@ -41,7 +41,7 @@ Public Partial Class WebForm1
 
             Dim subReportItem2 As SubReport = CType(masterReport.Items.Find("SubReport2", True)(0), SubReport)
             Dim subReportSource2 As TypeReportSource = CType(subReportItem2.ReportSource, TypeReportSource)
-            Dim subReportType2 As Type = Type.[GetType](subReportSource2.TypeName)
+            Dim subReportType2 As Type = Type.GetType(subReportSource2.TypeName)
             Dim childReport2 As Report = CType(Activator.CreateInstance(subReportType2), Report)
             CType(childReport2.DataSource, SqlDataSource).ConnectionString = myConnectionString
             subReportItem2.ReportSource = New InstanceReportSource() With {.ReportDocument = childReport2}
