@@ -47,9 +47,9 @@ Public Partial Class WebForm1
             subReportItem2.ReportSource = New InstanceReportSource() With {.ReportDocument = childReport2}
 
             ' The master goes in as an instance so both replaced subreport sources are kept.
-            Dim instanceReportSource As InstanceReportSource = New InstanceReportSource()
-            instanceReportSource.ReportDocument = masterReport
-            ReportViewer2.ReportSource = instanceReportSource
+            Dim masterReportSource As InstanceReportSource = New InstanceReportSource()
+            masterReportSource.ReportDocument = masterReport
+            ReportViewer2.ReportSource = masterReportSource
         End If
     End Sub
 
